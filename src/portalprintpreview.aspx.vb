@@ -40,6 +40,7 @@ Partial Class PP_PortalPrintPreview
                 Dim _Criteria As New Cylaza.Mediware.CAS.Core.Criteria
                 HospitalDto = _HospitalBLL.Retrieve(_Criteria)(0)
                 If HospitalDto.CentralHospital <> True Then
+                    strFileData = strFileData.Replace("[MhCode]", "")
                     strFileData = strFileData.Replace("[HospitalName]", Server.HtmlEncode(StrConv(HospitalDto.HospitalName, VbStrConv.ProperCase)))
                     Dim address As String = ""
                     If HospitalDto.HospitalAddress1.Trim.Length > 0 Then
@@ -112,6 +113,7 @@ Partial Class PP_PortalPrintPreview
                     strFileData = strFileData.Replace("[ApproximateTime]", "")
                 ElseIf hosSettings.AppointmentMode = 0 Then
                     strFileData = strFileData.Replace("[SlotTime]", "")
+                    strFileData = strFileData.Replace("[ApproximateTime]", "")
                 Else
                     strFileData = strFileData.Replace("[SlotTime]", "")
                     If Not IsDBNull(dtAppointInfo(0).Item("TIMESLOT")) Then
