@@ -15,7 +15,7 @@ SQL
 fi
 dotnet build src/App.vbproj -nologo -v q
 # stop the servers that an earlier run of this script started
-for f in "$run"/*.pid; do [ -f "$f" ] && kill "$(cat "$f")" 2>/dev/null; rm -f "$f"; done
+for f in "$run"/*.pid; do [ -f "$f" ] && { kill "$(cat "$f")" 2>/dev/null || true; rm -f "$f"; }; done
 sleep 1
 MONO_IOMAP=all PATH="$top/stubs:$PATH" setsid fastcgi-mono-server4 /applications=/:"$top/src" /socket=tcp:127.0.0.1:9000 \
   >"$run/fastcgi.log" 2>&1 &
