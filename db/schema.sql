@@ -15,5 +15,6 @@ CREATE TABLE AppointmentBooking (ApBk_Serial integer, ApBk_LocalHospitalCode var
     ApBk_PtNo varchar(20), APBK_APPDATE date NOT NULL, ApBk_AppFrom timestamp, TIMESLOT timestamp, APN_SERIALNO integer,
     ApBk_AppStandBy char(1) NOT NULL DEFAULT 'N', ApBk_APPTOKEN varchar(20) NOT NULL, ApBk_DocCode varchar(10) NOT NULL REFERENCES Doctor,
     ApBk_PTMobile varchar(20), ApBk_SpcCode varchar(10) REFERENCES Speciality, OPDTypeCode varchar(10),
-    ADC_CONSULTFEE char(1) NOT NULL DEFAULT 'N', RPC_SLNO integer, PRIMARY KEY (ApBk_Serial, ApBk_LocalHospitalCode));
+    ADC_CONSULTFEE char(1) NOT NULL DEFAULT 'N', RPC_SLNO integer,
+    ApBk_PortalUserCode integer REFERENCES PortalUser, PRIMARY KEY (ApBk_Serial, ApBk_LocalHospitalCode));
 CREATE TABLE ReceiptDetail (RPC_SLNO integer NOT NULL, RP_NO varchar(20) NOT NULL, PDC_DESC varchar(100), NETFEE numeric(12, 2) NOT NULL);

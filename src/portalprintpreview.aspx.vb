@@ -23,7 +23,7 @@ Partial Class PP_PortalPrintPreview
             Try
                 dtUserDetails = PortalUserBLL.UserDetails(PuC_Code)
                 Dim hospitalcode As String = Request("AppHospital")
-                dtAppointInfo = AppointmentBL.GetAppointmentInfo(Request("AppSerial"), hospitalcode, "", "S")
+                dtAppointInfo = AppointmentBL.GetAppointmentInfo(Request("AppSerial"), hospitalcode, "", "S", PuC_Code)
                 'Read html data 
                 Dim strSyspath As String = Server.MapPath(".") & "\html\"
                 Dim fn As New System.IO.FileInfo(strSyspath & "AppointmentSlip.html")
@@ -242,6 +242,7 @@ Partial Class PP_PortalPrintPreview
                 PrintAreaDiv.InnerHtml = strFileData
             Catch ex As Exception
                 _genFun.AddToLogFile("Method : " & Reflection.MethodInfo.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+                PrintAreaDiv.InnerText = "The appointment slip could not be shown."
             End Try
         End If
     End Sub

@@ -9,6 +9,7 @@ Public Class PortalTests
         Assert.Contains("John Smith", slip)
         Assert.Contains("Dr. Anna Grey", slip)
         Assert.Contains("City General Hospital", slip)
+        Assert.DoesNotContain("Anne Ward", Portal.Slip(1004, "MH1"))
     End Sub
 
     <Fact>
@@ -34,7 +35,7 @@ Public Class PortalTests
     <Fact>
     Public Sub UnknownSerialIsLoggedAndThePageAnswers()
         Dim serial As Integer = New Random().Next(900000, 999999)
-        Assert.Equal("", Portal.Slip(serial, "MH1"))
+        Assert.Equal("The appointment slip could not be shown.", Portal.Slip(serial, "MH1"))
         Dim log As String = IO.File.ReadAllText(IO.Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "src", "App_Data", "ErrorLog.txt"))
         Assert.Contains("AppSerial=" & serial & "&AppHospital=MH1", log)
     End Sub

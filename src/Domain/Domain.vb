@@ -19,12 +19,14 @@ Namespace Cylaza.Mediware.CAS.Domain
     End Module
 
     Public Class AppointmentBLL
-        ''' <summary>The booking with this serial at this (local) hospital, with its doctor and speciality.
+        ''' <summary>The booking with this serial at this (local) hospital that this portal user made, with its doctor and speciality.
         ''' The portal searches by serial only (searchBy "S"), so ptNo and searchBy choose nothing here.</summary>
-        Public Function GetAppointmentInfo(ByVal appSerial As Integer, ByVal hospitalCode As String, ByVal ptNo As String, ByVal searchBy As String) As DataTable
+        Public Function GetAppointmentInfo(ByVal appSerial As Integer, ByVal hospitalCode As String, ByVal ptNo As String, ByVal searchBy As String,
+                                           ByVal portalUserCode As Object) As DataTable
             Dim criteria As New Criteria
             criteria.Add("ApBk_Serial", "=", appSerial, "")
             criteria.Add("ApBk_LocalHospitalCode", "=", hospitalCode, "")
+            criteria.Add("ApBk_PortalUserCode", "=", portalUserCode, "")
             Return Query("SELECT b.*, DOC_NAME, SPC_DESC FROM AppointmentBooking b JOIN Doctor ON DOC_CODE = ApBk_DocCode" &
                          " LEFT JOIN Speciality ON SPC_CODE = ApBk_SpcCode", criteria)
         End Function
