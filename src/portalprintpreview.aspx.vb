@@ -148,7 +148,6 @@ Partial Class PP_PortalPrintPreview
                 End If
                 ' ''new code to print OPD type
                 Dim PathBL As New Cylaza.Mediware.CAS.Domain.SettingsBLL
-                Dim t_OPDName As String = ""
                 If Not IsDBNull(dtAppointInfo(0).Item("OPDTypeCode")) Then
                     dtUserDetails = PathBL.GetOPDTypes(dtAppointInfo(0).Item("ApBk_LocalHospitalCode"), dtAppointInfo(0).Item("OPDTypeCode"))
                     If dtUserDetails.Rows.Count > 0 Then
