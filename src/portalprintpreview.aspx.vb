@@ -147,9 +147,9 @@ Partial Class PP_PortalPrintPreview
                     strFileData = strFileData.Replace("[Speciality]", "")
                 End If
                 ' ''new code to print OPD type
-                Dim PathBL As New Cylaza.Mediware.CAS.Domain.SettingsBLL
+                Dim OPDSettingsBLL As New Cylaza.Mediware.CAS.Domain.SettingsBLL
                 If Not IsDBNull(dtAppointInfo(0).Item("OPDTypeCode")) Then
-                    dtUserDetails = PathBL.GetOPDTypes(dtAppointInfo(0).Item("ApBk_LocalHospitalCode"), dtAppointInfo(0).Item("OPDTypeCode"))
+                    dtUserDetails = OPDSettingsBLL.GetOPDTypes(dtAppointInfo(0).Item("ApBk_LocalHospitalCode"), dtAppointInfo(0).Item("OPDTypeCode"))
                     If dtUserDetails.Rows.Count > 0 Then
                         If Not IsDBNull(dtUserDetails.Rows(0).Item("OPDC_DESC")) Then
                             strFileData = strFileData.Replace("[OPDType]", Server.HtmlEncode(CStr(dtUserDetails.Rows(0).Item("OPDC_DESC"))))
